@@ -8,7 +8,7 @@ Imports ExcelDataReader
 Public Class Application
 
     Public Visible As Boolean
-    Public DisplayAlerts As Boolean = True
+    Public DisplayAlerts As Boolean
     Public ReadOnly Workbooks As New Workbooks
 
     'The sheets of the workbook opened last
