@@ -56,6 +56,15 @@ Public Class Form1Tests
         Return File.ReadAllLines(Path.Combine(Path.GetDirectoryName(dlist), "parameter_h.txt"))
     End Function
 
+    'Chooses both files, then runs 変換
+    Private Shared Sub Convert(ByVal f As Form, ByVal dlist As String, ByVal gerber As String)
+        Click(f, "D_btn", dlist)
+        Click(f, "G_btn", gerber)
+        'Mono has no COM: the cleanup's FinalReleaseComObject refuses the stand-in's objects,
+        'after parameter_h.txt is closed
+        Assert.Throws(Of ArgumentException)(Sub() Click(f, "Conv_b"))
+    End Sub
+
     <Fact>
     Public Sub Start_ShowsDefaultChoices()
         Using f As New gerberconv.Form1
@@ -105,11 +114,7 @@ Public Class Form1Tests
                 CType(f.Controls("ComboBox" & i), ComboBox).SelectedIndex = 1
             Next
             Dim dlist As String = Copy("dlist.xlsx")
-            Click(f, "D_btn", dlist)
-            Click(f, "G_btn", dlist)
-            'Mono has no COM: the cleanup's FinalReleaseComObject refuses the stand-in's objects,
-            'after parameter_h.txt is closed
-            Assert.Throws(Of ArgumentException)(Sub() Click(f, "Conv_b"))
+            Convert(f, dlist, dlist)
             Assert.Equal({"%MOIN*%", "%FSTIX44Y44*%", "%AMTHERMAL*7,$1,$2,$3,$4,$5,$6*%",
                           "%ADD10C,0.5*%", "%ADD11R,1.2X0.6*%", "%ADD12THERMAL,0X0X1.8X1.2X0.3X45*%"}, Header(dlist))
         End Using
@@ -120,9 +125,7 @@ Public Class Form1Tests
         Using f As New gerberconv.Form1
             f.Show()
             Dim dlist As String = Copy("dlist_bad.xlsx")
-            Click(f, "D_btn", dlist)
-            Click(f, "G_btn", dlist)
-            Assert.Throws(Of ArgumentException)(Sub() Click(f, "Conv_b"))
+            Convert(f, dlist, dlist)
             'The second row, C without its size, ends the read
             Assert.Equal({"%MOMM*%", "%FSLAX43Y43*%", "%AMTHERMAL*7,$1,$2,$3,$4,$5,$6*%", "%ADD10C,0.5*%"}, Header(dlist))
         End Using
@@ -135,9 +138,7 @@ Public Class Form1Tests
             Dim dlist As String = Copy("dlist.xlsx")
             Dim gerber As String = Path.Combine(Path.GetDirectoryName(dlist), "board.gbr")
             File.WriteAllLines(gerber, {"G01*", "X0Y0D02*", "M02*"})
-            Click(f, "D_btn", dlist)
-            Click(f, "G_btn", gerber)
-            Assert.Throws(Of ArgumentException)(Sub() Click(f, "Conv_b"))
+            Convert(f, dlist, gerber)
 
             Assert.Equal("変換完了！", Assert.Single(Click(f, "Plus_b"))(0))
             Dim expected() As String = Header(dlist).Concat(File.ReadAllLines(gerber)).ToArray()
