@@ -133,12 +133,15 @@ Public Class Form1
             fileWriter.WriteLine("%AMTHERMAL*7,$1,$2,$3,$4,$5,$6*%")
 
             'ここから、Excelファイルの読み込み
-            Dim objExcel As Excel.Application
+            Dim objExcel As Excel.Application = Nothing
             Dim objBooks As Excel.Workbooks
             Dim objBook As Excel.Workbook
             Dim objSheets As Excel.Sheets
             Dim objSheet As Excel.Worksheet
             Dim objRange As Excel.Range
+            ' Excel processes running before this one are not killed below.
+            Dim procBefore As System.Diagnostics.Process() = System.Diagnostics.Process.GetProcessesByName("excel")
+            Try
             'インスタンスを生成
             objExcel = CreateObject("Excel.Application")
 
@@ -173,9 +176,9 @@ Public Class Form1
                 Dcode = objRange(i, 1).value '1列目形状区分
                 ' Column 1 is upper-cased so that "c", "r" and "t" match too. Column 2,
                 ' upper-cased into Width, becomes the D-code written after %AD.
-                aPtype = Dcode.ToUpper          'アルファベット文字を大文字に統一
+                aPtype = UCase(Dcode)           'アルファベット文字を大文字に統一
                 Height = objRange(i, 2).value   '2列目Dコード
-                Width = Height.ToUpper          'アルファベット文字を大文字に統一
+                Width = UCase(Height)           'アルファベット文字を大文字に統一
                 Thern1 = objRange(i, 3).value   '3列目
                 Thern2 = objRange(i, 4).value   '4列目
                 ApType_U = objRange(i, 5).value '5列目
@@ -221,6 +224,12 @@ Public Class Form1
                 fileWriter.WriteLine()
 
             Next
+            Catch
+                ' Close the header and quit Excel before the error goes on.
+                fileWriter.Close()
+                If objExcel IsNot Nothing Then objExcel.Quit()
+                Throw
+            End Try
 
             'パラメータファイルを閉じる
             fileWriter.Close()
@@ -250,7 +259,7 @@ Public Class Form1
             Dim proc As System.Diagnostics.Process
 
             For Each proc In procList
-                If proc.MainWindowTitle = "" Then
+                If proc.MainWindowTitle = "" And Not procBefore.Any(Function(p) p.Id = proc.Id) Then
                     proc.Kill()
                 End If
             Next
@@ -289,7 +298,7 @@ ReadEnd:
             Dim proc2 As System.Diagnostics.Process
 
             For Each proc2 In procList2
-                If proc2.MainWindowTitle = "" Then
+                If proc2.MainWindowTitle = "" And Not procBefore.Any(Function(p) p.Id = proc2.Id) Then
                     proc2.Kill()
                 End If
             Next
@@ -316,15 +325,15 @@ ReadEnd:
 
         Else
 
-            ' copy A + B C writes the header first and the Gerber data after it into a new
+            ' copy /b A + B C writes the header first and the Gerber data after it into a new
             ' file. For example, board.gbr becomes board.gbrx.
             cmd1 = """" & Folder_Name_Dfile & "\parameter_h.txt"" + "
             cmd2 = """" & G_file & """ "
             cmd3 = """" & G_file & "x"""
 
-            ' Shell returns without waiting for copy to finish. parameter_h.txt must already
+            ' Shell waits for copy to finish. parameter_h.txt must already
             ' exist, so the conversion button has to run first.
-            Shell("cmd.exe /c copy " & cmd1 & cmd2 & cmd3, vbHide)
+            Shell("cmd.exe /c copy /b " & cmd1 & cmd2 & cmd3, vbHide, True)
 
             MessageBox.Show("OK！拡張ガーバーファイルは、元のファイル名の拡張子にXが足されて作成されます。", "変換完了！")
 

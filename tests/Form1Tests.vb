@@ -120,14 +120,30 @@ Public Class Form1Tests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub Convert_StopsAtFirstBadRow()
+    'The second row, C without its D-code, or a blank row, ends the read
+    <Theory>
+    <InlineData("dlist_bad.xlsx")>
+    <InlineData("dlist_blank.xlsx")>
+    Public Sub Convert_StopsAtFirstBadRow(ByVal name As String)
         Using f As New gerberconv.Form1
             f.Show()
-            Dim dlist As String = Copy("dlist_bad.xlsx")
+            Dim dlist As String = Copy(name)
             Convert(f, dlist, dlist)
-            'The second row, C without its size, ends the read
             Assert.Equal({"%MOMM*%", "%FSLAX43Y43*%", "%AMTHERMAL*7,$1,$2,$3,$4,$5,$6*%", "%ADD10C,0.5*%"}, Header(dlist))
+        End Using
+    End Sub
+
+    'The lines written before the failure reach the file, which is closed
+    <Fact>
+    Public Sub Convert_ListNoWorkbook_ClosesHeaderWritten()
+        Using f As New gerberconv.Form1
+            f.Show()
+            Dim text As String = Copy("dlist.xlsx")
+            File.WriteAllText(text, "C,D10,0.5")
+            Click(f, "D_btn", text)
+            Click(f, "G_btn", text)
+            Assert.ThrowsAny(Of Exception)(Sub() Click(f, "Conv_b"))
+            Assert.Equal({"%MOMM*%", "%FSLAX43Y43*%", "%AMTHERMAL*7,$1,$2,$3,$4,$5,$6*%"}, Header(text))
         End Using
     End Sub
 
@@ -141,13 +157,7 @@ Public Class Form1Tests
             Convert(f, dlist, gerber)
 
             Assert.Equal("変換完了！", Assert.Single(Click(f, "Plus_b"))(0))
-            Dim expected() As String = Header(dlist).Concat(File.ReadAllLines(gerber)).ToArray()
-            'Shell does not wait for the copy
-            For i As Integer = 1 To 50
-                If File.Exists(gerber & "x") AndAlso File.ReadAllLines(gerber & "x").SequenceEqual(expected) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Equal(expected, File.ReadAllLines(gerber & "x"))
+            Assert.Equal(Header(dlist).Concat(File.ReadAllLines(gerber)), File.ReadAllLines(gerber & "x"))
         End Using
     End Sub
 
