@@ -165,55 +165,55 @@ Public Class Form1
             objRange = objSheet.Cells
 
             Dim i As Integer
-            Dim Dcode, aPtype, Height, Width, Thern1, Thern2,
-            ApType_U, Height_U, Width_U, Radius_U As String
+            Dim ApTypeCell, ApType, DcodeCell, Dcode, Param1, Param2,
+            Param3, Param4, Param5, Param6 As String
 
             ' Every row from 1 to the last used cell must be a valid aperture line, so the
             ' sheet must have no heading row. The first row that fails jumps to ReadEnd, which
             ' stops the whole read, but lines already written stay in the file.
             For i = 1 To Maxcell_row
                 'エクセルのシートから値を取得
-                Dcode = objRange(i, 1).value '1列目形状区分
+                ApTypeCell = objRange(i, 1).value '1列目形状区分
                 ' Column 1 is upper-cased so that "c", "r" and "t" match too. Column 2,
-                ' upper-cased into Width, becomes the D-code written after %AD.
-                aPtype = UCase(Dcode)           'アルファベット文字を大文字に統一
-                Height = objRange(i, 2).value   '2列目Dコード
-                Width = UCase(Height)           'アルファベット文字を大文字に統一
-                Thern1 = objRange(i, 3).value   '3列目
-                Thern2 = objRange(i, 4).value   '4列目
-                ApType_U = objRange(i, 5).value '5列目
-                Height_U = objRange(i, 6).value '6列目
-                Width_U = objRange(i, 7).value
-                Radius_U = objRange(i, 8).value
+                ' upper-cased into Dcode, becomes the D-code written after %AD.
+                ApType = UCase(ApTypeCell)           'アルファベット文字を大文字に統一
+                DcodeCell = objRange(i, 2).value   '2列目Dコード
+                Dcode = UCase(DcodeCell)           'アルファベット文字を大文字に統一
+                Param1 = objRange(i, 3).value   '3列目
+                Param2 = objRange(i, 4).value   '4列目
+                Param3 = objRange(i, 5).value '5列目
+                Param4 = objRange(i, 6).value '6列目
+                Param5 = objRange(i, 7).value
+                Param6 = objRange(i, 8).value
 
-                If aPtype = "C" Then                                     '1列目が「C」（円）の時の処理
+                If ApType = "C" Then                                     '1列目が「C」（円）の時の処理
 
-                    If Height = "" Or Thern1 = "" Then
+                    If DcodeCell = "" Or Param1 = "" Then
                         GoTo ReadEnd
                     End If
 
                     ' For example, the row C, d10, 0.5 writes %ADD10C,0.5*%. WriteLine at the
                     ' end of the loop closes each aperture line.
-                    fileWriter.Write("%AD" + Width + "C," + Thern1 + "*%")
+                    fileWriter.Write("%AD" + Dcode + "C," + Param1 + "*%")
 
-                ElseIf aPtype = "R" Then                                    '1列目が「R」（四角）の時の処理
+                ElseIf ApType = "R" Then                                    '1列目が「R」（四角）の時の処理
 
-                    If Height = "" Or Thern1 = "" Or Thern2 = "" Then
+                    If DcodeCell = "" Or Param1 = "" Or Param2 = "" Then
                         GoTo ReadEnd
                     End If
 
                     ' For example, the row R, D11, 1.0, 0.5 writes %ADD11R,1.0X0.5*%.
-                    fileWriter.Write("%AD" + Width + "R," + Thern1 + "X" + Thern2 + "*%")
+                    fileWriter.Write("%AD" + Dcode + "R," + Param1 + "X" + Param2 + "*%")
 
-                ElseIf aPtype = "T" Then                                    '1列目が「T」（サーマル）の時の処理
+                ElseIf ApType = "T" Then                                    '1列目が「T」（サーマル）の時の処理
 
-                    If Height = "" Or Thern1 = "" Or Thern2 = "" Or ApType_U = "" Or Height_U = "" Or Width_U = "" Or Radius_U = "" Then
+                    If DcodeCell = "" Or Param1 = "" Or Param2 = "" Or Param3 = "" Or Param4 = "" Or Param5 = "" Or Param6 = "" Then
                         GoTo ReadEnd
                     End If
 
                     ' The six values fill $1 to $6 of the THERMAL macro in column order, so a
                     ' T row needs columns 3 to 8 all filled.
-                    fileWriter.Write("%AD" + Width + "THERMAL," + Thern1 + "X" + Thern2 + "X" + ApType_U + "X" + Height_U + "X" + Width_U + "X" + Radius_U + "*%")
+                    fileWriter.Write("%AD" + Dcode + "THERMAL," + Param1 + "X" + Param2 + "X" + Param3 + "X" + Param4 + "X" + Param5 + "X" + Param6 + "*%")
 
                 Else
 
