@@ -14,7 +14,7 @@ Public Class Form1
     Dim Folder_Name_Dfile As String
     Dim Folder_Name_Gfile As String
 
-    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'コンボボックスの設定
         ComboBox1.Items.Add("MM")
@@ -116,10 +116,7 @@ Public Class Form1
             Exit Sub
 
         Else
-            Dim Fnamep As String
             Dim Maxcell_row, Maxcell_column As Integer
-
-            Fnamep = D_file
 
             'D-Listパラメータの設定
             Dim fileWriter As New System.IO.StreamWriter(Folder_Name_Dfile & "\parameter_h.txt", False, System.Text.Encoding.Default)
@@ -149,7 +146,7 @@ Public Class Form1
             objBooks = objExcel.Workbooks
 
             'ブックを開く
-            objBook = objBooks.Open(Fnamep)
+            objBook = objBooks.Open(D_file)
 
             'シート関連のオブジェクトを取得
             objSheets = objExcel.Worksheets
